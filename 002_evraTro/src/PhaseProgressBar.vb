@@ -262,6 +262,41 @@ Public Class PhaseProgressBar
         Return True
     End Function
 
+    ''' <summary>
+    ''' Builds the six-point outline of a phase, point 0 at its top left. Phases lie left to right
+    ''' from x = 0, each as wide as DetermineTextCenterBuffer counts it plus TextBufferForCentering.
+    ''' Every phase but the last ends in a point PointLength long that reaches into the next one,
+    ''' and every phase but the first has a notch PointLength deep where that point sits.
+    ''' </summary>
+    Private Function DeterminePhasePoly(ByVal g As Graphics, ByVal rowNumber As Integer) As Point()
+        Dim startX As Single = 0
+        Dim endX As Single = 0
+        Dim notchLength As Integer = 0
+        Dim tipLength As Integer = 0
+        Dim midY As Integer = CInt(Me.Height / 2)
+        Dim itemNumber As Integer
+
+        For itemNumber = 1 To rowNumber
+            startX = endX
+            endX += g.MeasureString(m_Phases(itemNumber).Text, m_Phases(itemNumber).CurrentFont).Width _
+                    + TextBuffer + 2 + TextBufferForCentering
+            If itemNumber > 1 Then
+                endX += PointLength
+            End If
+        Next
+
+        If rowNumber > 1 Then
+            notchLength = PointLength
+        End If
+        If rowNumber < m_Phases.Count Then
+            tipLength = PointLength
+        End If
+
+        Return New Point() {New Point(CInt(startX), 0), New Point(CInt(endX), 0), _
+                            New Point(CInt(endX) + tipLength, midY), New Point(CInt(endX), Me.Height), _
+                            New Point(CInt(startX), Me.Height), New Point(CInt(startX) + notchLength, midY)}
+    End Function
+
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
         Dim g As Graphics = e.Graphics
         Dim brush As SolidBrush
