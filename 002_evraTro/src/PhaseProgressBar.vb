@@ -167,16 +167,17 @@ Public Class PhaseProgressBar
         Dim rowNumber As Integer
 
         ' Every phase under the cursor is marked selected and all others cleared. A click outside
-        ' every phase clears all IsSelected flags but leaves SelectedIndex unchanged.
+        ' every phase clears all IsSelected flags but leaves SelectedIndex unchanged. Every click
+        ' repaints the control.
         For rowNumber = 1 To m_Phases.Count
             If pointInPolygon(mouseX, mouseY, rowNumber) Then
                 SelectedIndex = rowNumber
-                Me.Invalidate()
                 m_Phases(rowNumber).IsSelected = True
             Else
                 m_Phases(rowNumber).IsSelected = False
             End If
         Next
+        Me.Invalidate()
 
         MyBase.OnClick(e)
 
@@ -360,6 +361,9 @@ Public Class PhaseProgressBar
             End If
 
             g.DrawString(strToDraw, fnt, brushF, endX, endY)   'Draw the current phases text
+            pen.Dispose()
+            brushF.Dispose()
+            brush.Dispose()
 
         Next
 
