@@ -22,10 +22,10 @@ Public Class Form1
         item.Text = "Entry"
         item.Font = New System.Drawing.Font("Arial", 10, FontStyle.Regular)
         item.Font_Selected = New System.Drawing.Font("Arial", 12, FontStyle.Bold)
-        item.FontColor = Color.FromArgb(-16777216)
-        item.FontColor_Selected = Color.FromArgb(-16776961)
-        item.BackColor = Color.FromArgb(2030043084)
-        item.BackColor_Selected = Color.FromArgb(2030042880)
+        item.FontColor = Color.FromArgb(&HFF000000)
+        item.FontColor_Selected = Color.FromArgb(&HFF0000FF)
+        item.BackColor = Color.FromArgb(&H78FFFFCC)
+        item.BackColor_Selected = Color.FromArgb(&H78FFFF00)
         item.BorderColor = Color.Black
         item.BorderColor_Selected = Color.BlueViolet
         Me.PhaseProgressBar1.AddPhase(item)
@@ -34,10 +34,10 @@ Public Class Form1
         item.Text = "Negotiate"
         item.Font = New System.Drawing.Font("Arial", 10, FontStyle.Regular)
         item.Font_Selected = New System.Drawing.Font("Arial", 12, FontStyle.Bold)
-        item.FontColor = Color.FromArgb(-16777216)
-        item.FontColor_Selected = Color.FromArgb(-16776961)
-        item.BackColor = Color.FromArgb(2030043084)
-        item.BackColor_Selected = Color.FromArgb(2030042880)
+        item.FontColor = Color.FromArgb(&HFF000000)
+        item.FontColor_Selected = Color.FromArgb(&HFF0000FF)
+        item.BackColor = Color.FromArgb(&H78FFFFCC)
+        item.BackColor_Selected = Color.FromArgb(&H78FFFF00)
         item.BorderColor = Color.Black
         item.BorderColor_Selected = Color.Blue
         Me.PhaseProgressBar1.AddPhase(item)
@@ -46,10 +46,10 @@ Public Class Form1
         item.Text = "Design"
         item.Font = New System.Drawing.Font("Arial", 10, FontStyle.Regular)
         item.Font_Selected = New System.Drawing.Font("Arial", 12, FontStyle.Bold)
-        item.FontColor = Color.FromArgb(-16777216)
-        item.FontColor_Selected = Color.FromArgb(-16776961)
-        item.BackColor = Color.FromArgb(2030043084)
-        item.BackColor_Selected = Color.FromArgb(2030042880)
+        item.FontColor = Color.FromArgb(&HFF000000)
+        item.FontColor_Selected = Color.FromArgb(&HFF0000FF)
+        item.BackColor = Color.FromArgb(&H78FFFFCC)
+        item.BackColor_Selected = Color.FromArgb(&H78FFFF00)
         item.BorderColor = Color.Black
         item.BorderColor_Selected = Color.Chocolate
         Me.PhaseProgressBar1.AddPhase(item)
@@ -58,10 +58,10 @@ Public Class Form1
         item.Text = "Develop"
         item.Font = New System.Drawing.Font("Arial", 10, FontStyle.Regular)
         item.Font_Selected = New System.Drawing.Font("Arial", 12, FontStyle.Bold)
-        item.FontColor = Color.FromArgb(-16777216)
-        item.FontColor_Selected = Color.FromArgb(-16776961)
-        item.BackColor = Color.FromArgb(2030043084)
-        item.BackColor_Selected = Color.FromArgb(2030042880)
+        item.FontColor = Color.FromArgb(&HFF000000)
+        item.FontColor_Selected = Color.FromArgb(&HFF0000FF)
+        item.BackColor = Color.FromArgb(&H78FFFFCC)
+        item.BackColor_Selected = Color.FromArgb(&H78FFFF00)
         item.BorderColor = Color.Black
         item.BorderColor_Selected = Color.Goldenrod
         Me.PhaseProgressBar1.AddPhase(item)
@@ -70,10 +70,10 @@ Public Class Form1
         item.Text = "Test"
         item.Font = New System.Drawing.Font("Arial", 10, FontStyle.Regular)
         item.Font_Selected = New System.Drawing.Font("Arial", 12, FontStyle.Bold)
-        item.FontColor = Color.FromArgb(-16777216)
-        item.FontColor_Selected = Color.FromArgb(-16776961)
-        item.BackColor = Color.FromArgb(2030043084)
-        item.BackColor_Selected = Color.FromArgb(2030042880)
+        item.FontColor = Color.FromArgb(&HFF000000)
+        item.FontColor_Selected = Color.FromArgb(&HFF0000FF)
+        item.BackColor = Color.FromArgb(&H78FFFFCC)
+        item.BackColor_Selected = Color.FromArgb(&H78FFFF00)
         item.BorderColor = Color.Black
         item.BorderColor_Selected = Color.DodgerBlue
         Me.PhaseProgressBar1.AddPhase(item)
@@ -82,10 +82,10 @@ Public Class Form1
         item.Text = "Release"
         item.Font = New System.Drawing.Font("Arial", 10, FontStyle.Regular)
         item.Font_Selected = New System.Drawing.Font("Arial", 12, FontStyle.Bold)
-        item.FontColor = Color.FromArgb(-16777216)
-        item.FontColor_Selected = Color.FromArgb(-16776961)
-        item.BackColor = Color.FromArgb(2030043084)
-        item.BackColor_Selected = Color.FromArgb(2030042880)
+        item.FontColor = Color.FromArgb(&HFF000000)
+        item.FontColor_Selected = Color.FromArgb(&HFF0000FF)
+        item.BackColor = Color.FromArgb(&H78FFFFCC)
+        item.BackColor_Selected = Color.FromArgb(&H78FFFF00)
         item.BorderColor = Color.Black
         item.BorderColor_Selected = Color.IndianRed
         Me.PhaseProgressBar1.AddPhase(item)
@@ -94,10 +94,10 @@ Public Class Form1
         item.Text = "Retire"
         item.Font = New System.Drawing.Font("Arial", 10, FontStyle.Regular)
         item.Font_Selected = New System.Drawing.Font("Arial", 12, FontStyle.Bold)
-        item.FontColor = Color.FromArgb(-16777216)
-        item.FontColor_Selected = Color.FromArgb(-16776961)
-        item.BackColor = Color.FromArgb(2030043084)
-        item.BackColor_Selected = Color.FromArgb(2030042880)
+        item.FontColor = Color.FromArgb(&HFF000000)
+        item.FontColor_Selected = Color.FromArgb(&HFF0000FF)
+        item.BackColor = Color.FromArgb(&H78FFFFCC)
+        item.BackColor_Selected = Color.FromArgb(&H78FFFF00)
         item.BorderColor = Color.Black
         item.BorderColor_Selected = Color.SeaShell
         Me.PhaseProgressBar1.AddPhase(item)
