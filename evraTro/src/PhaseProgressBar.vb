@@ -188,7 +188,7 @@ Public Class PhaseProgressBar
 
         Dim pointCounter As Integer
         Dim j As Integer
-        Dim c As Boolean = False
+        Dim inside As Boolean = False
         pointCounter = 0
         j = 0
         ' PolyPoints are the ones stored by the last OnPaint, so hit-testing matches what was
@@ -207,17 +207,17 @@ Public Class PhaseProgressBar
             ' Even-odd ray test: count the edges crossed by a horizontal ray running left from the
             ' point, and an odd count means inside. The straddle check guarantees the two Y values
             ' differ, so the division below never divides by zero.
-            If (((m_Phases(ItemNumber).polyPoints(pointCounter).Y < Yin) And (m_Phases(ItemNumber).polyPoints(j).Y >= Yin)) Or ((m_Phases(ItemNumber).polyPoints(j).Y < Yin) And (m_Phases(ItemNumber).polyPoints(pointCounter).Y >= Yin))) Then
-                If (m_Phases(ItemNumber).polyPoints(pointCounter).X + (Yin - m_Phases(ItemNumber).polyPoints(pointCounter).Y) / _
-                    (m_Phases(ItemNumber).polyPoints(j).Y - _
-                    m_Phases(ItemNumber).polyPoints(pointCounter).Y) * (m_Phases(ItemNumber).polyPoints(j).X - _
-                    m_Phases(ItemNumber).polyPoints(pointCounter).X) < Xin) Then
-                    c = Not c
+            If (((m_Phases(ItemNumber).PolyPoints(pointCounter).Y < Yin) And (m_Phases(ItemNumber).PolyPoints(j).Y >= Yin)) Or ((m_Phases(ItemNumber).PolyPoints(j).Y < Yin) And (m_Phases(ItemNumber).PolyPoints(pointCounter).Y >= Yin))) Then
+                If (m_Phases(ItemNumber).PolyPoints(pointCounter).X + (Yin - m_Phases(ItemNumber).PolyPoints(pointCounter).Y) / _
+                    (m_Phases(ItemNumber).PolyPoints(j).Y - _
+                    m_Phases(ItemNumber).PolyPoints(pointCounter).Y) * (m_Phases(ItemNumber).PolyPoints(j).X - _
+                    m_Phases(ItemNumber).PolyPoints(pointCounter).X) < Xin) Then
+                    inside = Not inside
                 End If
             End If
         Next
 
-        Return c
+        Return inside
     End Function
 
     Private Function DetermineTextCenterBuffer(ByVal g As Graphics) As Boolean
@@ -305,8 +305,8 @@ Public Class PhaseProgressBar
         Dim fnt As Font
         Dim strToDraw As String
         Dim pen As Pen
-        Dim endX As Single = 0
-        Dim endY As Single = 0
+        Dim textX As Single = 0
+        Dim textY As Single = 0
         Dim meColor As Color
         Dim rowNumber As Integer
 
@@ -340,27 +340,27 @@ Public Class PhaseProgressBar
             ' the font height.
             If rowNumber = m_Phases.Count And rowNumber = 1 Then
 
-                endX = m_Phases(rowNumber).polypoints(0).X + TextBuffer / 2 + TextBufferForCentering / 2
-                endY = (Me.Height - fnt.Height) / 2
+                textX = m_Phases(rowNumber).PolyPoints(0).X + TextBuffer / 2 + TextBufferForCentering / 2
+                textY = (Me.Height - fnt.Height) / 2
 
             ElseIf rowNumber = m_Phases.Count Then
 
-                endX = m_Phases(rowNumber).polypoints(0).X + TextBuffer / 2 + TextBufferForCentering / 2 + PointLength
-                endY = (Me.Height - fnt.Height) / 2
+                textX = m_Phases(rowNumber).PolyPoints(0).X + TextBuffer / 2 + TextBufferForCentering / 2 + PointLength
+                textY = (Me.Height - fnt.Height) / 2
 
             ElseIf rowNumber = 1 Then
 
-                endX = m_Phases(rowNumber).polypoints(0).X + TextBuffer / 2 + TextBufferForCentering / 2 + PointLength / 3
-                endY = (Me.Height - fnt.Height) / 2
+                textX = m_Phases(rowNumber).PolyPoints(0).X + TextBuffer / 2 + TextBufferForCentering / 2 + PointLength / 3
+                textY = (Me.Height - fnt.Height) / 2
 
             Else
 
-                endX = m_Phases(rowNumber).polypoints(0).X + TextBuffer / 2 + TextBufferForCentering / 2 + PointLength + PointLength / 3
-                endY = (Me.Height - fnt.Height) / 2
+                textX = m_Phases(rowNumber).PolyPoints(0).X + TextBuffer / 2 + TextBufferForCentering / 2 + PointLength + PointLength / 3
+                textY = (Me.Height - fnt.Height) / 2
 
             End If
 
-            g.DrawString(strToDraw, fnt, brushF, endX, endY)   'Draw the current phases text
+            g.DrawString(strToDraw, fnt, brushF, textX, textY)   'Draw the current phases text
             pen.Dispose()
             brushF.Dispose()
             brush.Dispose()
